@@ -51,18 +51,16 @@ Namespace System.Management
             Dim root As String = If(Environment.GetEnvironmentVariable("CALRADOR_WMI_ROOT"), "/")
             Select Case _Path.ToLower()
                 Case "win32_operatingsystem"
-                    Dim idFile As String = Path.Combine(root, "etc/machine-id")
-                    If File.Exists(idFile) Then
-                        moc.Items.Add(New ManagementObject("SerialNumber", File.ReadAllText(idFile).Trim()))
+                    Dim id As String = ReadOrNothing(Path.Combine(root, "etc/machine-id"))
+                    If id IsNot Nothing Then
+                        moc.Items.Add(New ManagementObject("SerialNumber", id))
                     End If
                 Case "win32_diskdrive"
                     For Each disk As String In SortedEntries(Path.Combine(root, "sys/block"))
-                        For Each serialFile As String In {Path.Combine(disk, "serial"), Path.Combine(disk, "device/serial")}
-                            If File.Exists(serialFile) Then
-                                moc.Items.Add(New ManagementObject("SerialNumber", File.ReadAllText(serialFile).Trim()))
-                                Exit For
-                            End If
-                        Next
+                        Dim serial As String = If(ReadOrNothing(Path.Combine(disk, "serial")), ReadOrNothing(Path.Combine(disk, "device/serial")))
+                        If serial IsNot Nothing Then
+                            moc.Items.Add(New ManagementObject("SerialNumber", serial))
+                        End If
                     Next
                 Case "win32_networkadapter"
                     For Each adapter As String In SortedEntries(Path.Combine(root, "sys/class/net"))

@@ -1,13 +1,9 @@
 Public Class DebugUtilTests
-    Private Shared Function LogFile(name As String) As String
-        Return Path.Combine(Application.StartupPath, name & ".txt")
-    End Function
-
     Private Shared Function Fresh(name As String) As String
         For Each f As String In Directory.GetFiles(Application.StartupPath, name & "*.txt")
             File.Delete(f)
         Next
-        Return LogFile(name)
+        Return Path.Combine(Application.StartupPath, name & ".txt")
     End Function
 
     <Fact>
