@@ -39,13 +39,13 @@ Public Class DebugUtil
     Private Shared Sub WriteErrorLog(ByVal labelName As String, ByVal str As String, ByVal isCatchException As Boolean)
         Dim FILE_NAME As String = Application.StartupPath & "\" & labelName & ".txt"
 
-        Dim fi As New FileInfo(FILE_NAME)
-        If fi.Exists AndAlso fi.Length > 1024 * 1024 Then
-            fi.MoveTo(Application.StartupPath & "\" & labelName & "_" & DateTime.Now.ToString("yyyyMMddHHmmss") & ".txt")
-        End If
-
         Dim sr As StreamWriter = Nothing
         Try
+            Dim fi As New FileInfo(FILE_NAME)
+            If fi.Exists AndAlso fi.Length > 1024 * 1024 Then
+                fi.MoveTo(Application.StartupPath & "\" & labelName & "_" & DateTime.Now.ToString("yyyyMMddHHmmss") & ".txt")
+            End If
+
             sr = System.IO.File.AppendText(FILE_NAME)
             sr.WriteLine(str)
             sr.Flush()

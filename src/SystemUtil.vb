@@ -32,6 +32,8 @@ Public Class SystemUtil
             sb.Append(mo("SerialNumber"))
             Exit For
         Next
+        moc.Dispose()
+        mc.Dispose()
         Dim SerialNumber As String = sb.ToString
 
         If ReplaceCheckName(SerialNumber, "OS情報") Then
@@ -49,6 +51,8 @@ Public Class SystemUtil
             sb.Append(mo("SerialNumber"))
             Exit For
         Next
+        moc.Dispose()
+        mc.Dispose()
         Dim SerialNumber As String = sb.ToString
 
         ' A blank serial is returned as is, with no warning; only a non-blank one is normalised.
@@ -82,6 +86,8 @@ Public Class SystemUtil
                 sb.Append(ob.GetPropertyValue("MACAddress")).Append(" ")
                 Exit For
             Next
+            moc.Dispose()
+            mos.Dispose()
             Return sb.ToString().Trim()
         Catch ex As Exception
             Return Nothing

@@ -30,16 +30,21 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObjectCollection
-        Implements IEnumerable
+        Implements IEnumerable, IDisposable
 
         Friend ReadOnly Items As New List(Of ManagementObject)
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Items.GetEnumerator()
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Items.Clear()
+        End Sub
     End Class
 
     Public Class ManagementClass
+        Inherits ComponentModel.Component
         Private ReadOnly _Path As String
 
         Public Sub New(ByVal path As String)
@@ -104,6 +109,7 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObjectSearcher
+        Inherits ComponentModel.Component
         Private ReadOnly _Query As ObjectQuery
 
         Public Sub New(ByVal scope As ManagementScope, ByVal query As ObjectQuery)
