@@ -80,7 +80,7 @@ Public Class SystemUtil
             ' which GetMacAddress reports as a failed read.
             Dim mq As ObjectQuery = New ObjectQuery("select MACAddress from Win32_NetworkAdapter where AdapterTypeID=0")
             Dim mos As ManagementObjectSearcher = New ManagementObjectSearcher(ms, mq)
-            Dim moc As ManagementObjectCollection = mos.[Get]()
+            Dim moc As ManagementObjectCollection = mos.Get()
             Dim sb As StringBuilder = New StringBuilder()
             For Each ob As ManagementObject In moc
                 sb.Append(ob.GetPropertyValue("MACAddress")).Append(" ")
