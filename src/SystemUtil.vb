@@ -138,21 +138,21 @@ Public Class SystemUtil
     ''' Each Get call can show its own warning box, so up to four may appear.
     ''' </summary>
     Protected Shared Function IsDevelopmentPC(ByVal ninsyouPCName As String) As Boolean
-        Dim OSVersion As String = GetOSInfo()
+        Dim osSerialNumber As String = GetOSInfo()
         Dim processorText As String = GetProcessorText()
         Dim sPath As String = GetSPath()
         Dim macAddress As String = GetMacAddress()
-        Return IsDevelopmentPC(ninsyouPCName, OSVersion, macAddress, processorText, sPath)
+        Return IsDevelopmentPC(ninsyouPCName, osSerialNumber, macAddress, processorText, sPath)
     End Function
 
 
-    Protected Shared Function IsDevelopmentPC(ByVal ninsyouPCName As String, ByVal OSVersion As String, ByVal macAddress As String, ByVal processorText As String, ByVal sPath As String) As Boolean
+    Protected Shared Function IsDevelopmentPC(ByVal ninsyouPCName As String, ByVal osSerialNumber As String, ByVal macAddress As String, ByVal processorText As String, ByVal sPath As String) As Boolean
         ' All four checks must pass. The PC name is not normalised, so both spellings are listed.
         If ninsyouPCName <> "desktopdev01" AndAlso ninsyouPCName <> "DESKTOP-DEV01" Then
             Return False
         End If
 
-        If Not OSVersion.Contains("00000000000000aaoem") Then
+        If Not osSerialNumber.Contains("00000000000000aaoem") Then
             Return False
         End If
 
