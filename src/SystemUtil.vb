@@ -169,10 +169,10 @@ Public Class SystemUtil
     End Function
 
     ''' <summary>
-    ''' Writes under HKCU, so no admin rights are needed. The default &amp;H2AF8 is 11000 decimal.
+    ''' Writes under HKCU, so no admin rights are needed. The default is 11000.
     ''' Failures are reported and return False.
     ''' </summary>
-    Public Shared Function SetReg(Optional ByVal value As Int32 = &H2AF8) As Boolean
+    Public Shared Function SetReg(Optional ByVal value As Int32 = 11000) As Boolean
         Try
             Dim s As String = "Software\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION\"
 
