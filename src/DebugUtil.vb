@@ -87,11 +87,11 @@ Public Class DebugUtil
     End Sub
 
     Public Shared Sub ShowSystemError(Optional str As String = "")
-        Dim n As String = "起動処理でエラーが発生しました。アプリケーションを終了します。"
+        Dim message As String = "起動処理でエラーが発生しました。アプリケーションを終了します。"
         If Not String.IsNullOrWhiteSpace(str) Then
-            n &= vbCrLf & str
+            message &= vbCrLf & str
         End If
-        ShowMessageError(n)
+        ShowMessageError(message)
         ' Application.Exit returns, so code after ShowSystemError still runs.
         System.Windows.Forms.Application.Exit()
     End Sub
